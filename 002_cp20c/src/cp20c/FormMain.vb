@@ -130,7 +130,7 @@ Public Class FormMain
         btnRemoveStartMenu.Enabled = (isStartup) And Not (serviceInstalled)
         btnRunAsAdmin.Enabled = Not AdminUser
 
-        btnOpenLog.Enabled = IO.Directory.Exists(HomeFolder & "\logs")
+        btnOpenLog.Enabled = IO.Directory.Exists(LogFolder)
 
         ToolTips.SetToolTip(btnRunAsAdmin, GetMsg(Name, "tipRunAsAdmin", ""))
 
