@@ -74,15 +74,15 @@ Module Client
         IO.Directory.CreateDirectory(logFolder)
         Dim logName As String = If(profile = "", ".log", "." & profile & ".log")
         Dim parent As Process = Nothing
-        Dim me_ As Process = Process.GetCurrentProcess()
-        Dim line As String = me_.Id & vbTab & me_.StartTime.ToString("yyyy-MM-dd HH:mm:ss") & vbTab & String.Join(" ", args)
+        Dim self As Process = Process.GetCurrentProcess()
+        Dim line As String = self.Id & vbTab & self.StartTime.ToString("yyyy-MM-dd HH:mm:ss") & vbTab & String.Join(" ", args)
 
         If profile = "" Then
             IO.File.Delete(DieFile)
             For Each other As String In Sections().Where(Function(s) s <> "settings")
                 Dim info As New ProcessStartInfo(Reflection.Assembly.GetExecutingAssembly().Location, """" & args(0) & """" & If(service, " -service", "") & " -profile """ & other & """")
                 info.UseShellExecute = False
-                info.EnvironmentVariables("CP20C_PARENT") = me_.Id.ToString()
+                info.EnvironmentVariables("CP20C_PARENT") = self.Id.ToString()
                 Process.Start(info)
             Next
             profile = "settings"
