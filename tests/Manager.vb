@@ -5,11 +5,10 @@ Imports cp20c
 Public Class Manager
     Implements IDisposable
 
-    Public ReadOnly Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "cp20c-" & Guid.NewGuid.ToString("N"))
+    Public ReadOnly Folder As String = UseNewFolders()
     Public Form As FormMain
 
     Public Sub New(Optional ini As String = "")
-        UseFolders(Folder)
         If ini > "" Then
             IO.Directory.CreateDirectory(IO.Path.Combine(Folder, "appdata", "TORNERIO", "cp20c"))
             IO.File.WriteAllText(IO.Path.Combine(Folder, "appdata", "TORNERIO", "cp20c", "cp20c.ini"), ini)
@@ -24,20 +23,17 @@ Public Class Manager
         Application.DoEvents()
     End Sub
 
+    ' A new temporary folder for APPDATA and ALLUSERSPROFILE, given as Windows gives them, with backslashes
+    ' (MONO_IOMAP maps them).
     Public Shared Function UseNewFolders() As String
         Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "cp20c-" & Guid.NewGuid.ToString("N"))
-        UseFolders(folder)
-        Return folder
-    End Function
-
-    ' The folders are given as Windows gives them, with backslashes (MONO_IOMAP maps them).
-    Public Shared Sub UseFolders(folder As String)
         Environment.SetEnvironmentVariable("APPDATA", folder.Replace("/", "\") & "\appdata")
         Environment.SetEnvironmentVariable("ALLUSERSPROFILE", folder.Replace("/", "\") & "\all")
         If Not Environment.GetEnvironmentVariable("PATH").StartsWith(BinFolder) Then
             Environment.SetEnvironmentVariable("PATH", BinFolder & IO.Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
         End If
-    End Sub
+        Return folder
+    End Function
 
     ' Runs click and answers the message box that it shows with result; gives the box's title and text.
     Public Shared Function Answer(click As Action, Optional result As DialogResult = DialogResult.OK) As String
