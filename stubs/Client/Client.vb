@@ -107,7 +107,8 @@ Module Client
         ChangePidFile(Sub(lines) lines.Remove(line))
     End Sub
 
-    ' Changes PidFile's lines under a lock, as several client processes share it.
+    ' Changes PidFile's lines under a lock, as several client processes share it. The new lines are written
+    ' over the old ones before the file is cut to their length, so that a reader never finds it empty midway.
     Sub ChangePidFile(change As Action(Of List(Of String)))
         IO.Directory.CreateDirectory(UserDataPath)
         For attempt As Integer = 1 To 100
@@ -116,8 +117,9 @@ Module Client
                     Dim lines As List(Of String) = New IO.StreamReader(f).ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).ToList()
                     change(lines)
                     Dim bytes As Byte() = Text.Encoding.UTF8.GetBytes(String.Join("", lines.Select(Function(l) l & vbLf)))
-                    f.SetLength(0)
+                    f.Position = 0
                     f.Write(bytes, 0, bytes.Length)
+                    f.SetLength(bytes.Length)
                 End Using
                 Exit Sub
             Catch ex As IO.IOException
