@@ -27,6 +27,11 @@ Public Class ClientTests
                 Assert.Equal("", Rows(.gridProcs, 0))
                 Assert.False(IsServerRunning())
                 Assert.True(.btnStart.Enabled)
+
+                ' A process line with more fields than the grid has columns shows its first ones.
+                IO.File.WriteAllText(PidFile, Process.GetCurrentProcess().Id & vbTab & "2026-01-01 10:00:00" & vbTab & "-x" & vbTab & "more" & vbLf)
+                Assert.True(Manager.WaitFor(Function() Rows(.gridProcs, 2) = "-x"))
+                IO.File.WriteAllText(PidFile, "")
             End With
         End Using
     End Sub

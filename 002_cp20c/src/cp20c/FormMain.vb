@@ -245,7 +245,7 @@ Public Class FormMain
                 If GridLog.Rows.Count > 1 Then
                     Try
                         If istop Then
-                            If GridLog.SortOrder = SortOrder.None Then
+                            If GridLog.SortOrder = SortOrder.Descending Then
                                 GridLog.FirstDisplayedScrollingRowIndex = 0
                             Else
                                 GridLog.FirstDisplayedScrollingRowIndex = Math.Max(GridLog.Rows.Count - GridLog.DisplayedRowCount(False), 0)
@@ -281,7 +281,7 @@ Public Class FormMain
     End Sub
 
     Private Sub btnExportLog_Click(sender As Object, e As EventArgs) Handles btnExportLog.Click
-        Dim fn As String = LogFolder & "/" & lblLogFile.Text
+        Dim fn As String = logfile
         Dim xp As String = TempFolder & "/" & lblLogFile.Text
         Try
             FileIO.FileSystem.CopyFile(fn, xp, True)
@@ -557,10 +557,12 @@ Public Class FormMain
         Dim serr As String = ""
         If RunNodeClient({"-settings"}, True, sout, serr) Then
             sout = sout.Replace(vbLf, vbCrLf)
-            For pwdpos = sout.IndexOf("password=") + 9 To sout.Length - 1
-                If sout.Substring(pwdpos, 1) = vbCr Then Exit For
-                sout = sout.Remove(pwdpos, 1).Insert(pwdpos, "*")
-            Next
+            If sout.Contains("password=") Then
+                For pwdpos = sout.IndexOf("password=") + 9 To sout.Length - 1
+                    If sout.Substring(pwdpos, 1) = vbCr Then Exit For
+                    sout = sout.Remove(pwdpos, 1).Insert(pwdpos, "*")
+                Next
+            End If
 
             Dim fs As New FormSettings()
             fs.Text = MessageTitle
@@ -590,7 +592,7 @@ Public Class FormMain
             Dim newrow As New DataGridViewRow
             newrow.CreateCells(gridProcs)
             If pfields.Length >= newrow.Cells.Count Then
-                For pfield As Integer = 0 To pfields.Length - 1
+                For pfield As Integer = 0 To newrow.Cells.Count - 1
                     newrow.Cells(pfield).Value = pfields(pfield)
                 Next
                 gridProcs.Rows.Add(newrow)

@@ -19,7 +19,7 @@ Public Class FormSettings
 
     Public Sub SetTextMessage(t As String)
         ' The pre element keeps the text's line breaks and spacing when the browser renders it.
-        WebBrowser1.DocumentText = "<pre>" + t + "</pre>"
+        WebBrowser1.DocumentText = "<pre>" + Net.WebUtility.HtmlEncode(t) + "</pre>"
     End Sub
 
     Public Sub SetHTMLMessage(h As String)

@@ -181,9 +181,9 @@ Module Module2
 
 	Friend Function FileExtension(path As String) As String
 		Dim pos As Integer
-		' The last dot anywhere in the path counts, so "C:\a.b\f" gives the extension "b\f".
+		' Only a dot in the file name counts, so "C:\a.b\f" has no extension.
 		pos = InStrRev(path, ".")
-		If pos > 0 Then
+		If pos > InStrRev(path, "/") And pos > InStrRev(path, "\") Then
 			Return LCase(Mid(path, pos + 1))
 		Else
 			Return ""
@@ -195,7 +195,7 @@ Module Module2
 		pos = InStrRev(path, ".")
 		' A leading dot is optional here, so "doc.txt" becomes "doc.pdf" and "doc" gains ".pdf".
 		If Left(extension, 1) = "." Then extension = Mid(extension, 2)
-		If pos > 0 Then
+		If pos > InStrRev(path, "/") And pos > InStrRev(path, "\") Then
 			Return Mid(path, 1, pos) & extension
 		Else
 			Return path & "." & extension
@@ -205,7 +205,7 @@ Module Module2
 	Friend Function TrimExtension(path As String) As String
 		Dim pos As Integer
 		pos = InStrRev(path, ".")
-		If pos > 0 Then
+		If pos > InStrRev(path, "/") And pos > InStrRev(path, "\") Then
 			Return Left(path, pos - 1)
 		Else
 			Return path
