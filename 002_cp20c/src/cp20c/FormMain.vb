@@ -261,7 +261,7 @@ Public Class FormMain
 
     End Sub
 
-    Private Sub ToolStripButton1_Click(sender As Object, e As EventArgs) Handles btnOpenLog.Click
+    Private Sub btnOpenLog_Click(sender As Object, e As EventArgs) Handles btnOpenLog.Click
 
         If IO.Directory.Exists(LogFolder) Then
             With OpenFileDialog
@@ -602,7 +602,7 @@ Public Class FormMain
         TimerGrid.Interval = 10000
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles btnRunAsAdmin.Click
+    Private Sub btnRunAsAdmin_Click(sender As Object, e As EventArgs) Handles btnRunAsAdmin.Click
         Dim startInfo As ProcessStartInfo = New ProcessStartInfo(Application.ExecutablePath)
         startInfo.UseShellExecute = True
         startInfo.Verb = "runas"
