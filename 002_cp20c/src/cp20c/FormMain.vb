@@ -281,10 +281,9 @@ Public Class FormMain
     End Sub
 
     Private Sub btnExportLog_Click(sender As Object, e As EventArgs) Handles btnExportLog.Click
-        Dim fn As String = logfile
         Dim xp As String = TempFolder & "/" & lblLogFile.Text
         Try
-            FileIO.FileSystem.CopyFile(fn, xp, True)
+            FileIO.FileSystem.CopyFile(logfile, xp, True)
             Process.Start(xp)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, ErrorTitle)

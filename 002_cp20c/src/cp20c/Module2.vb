@@ -52,7 +52,7 @@ Module Module2
             End If
             ' SystemINI stays empty unless the folder exists after the create attempt.
             If IO.Directory.Exists(dir2) Then
-                SystemINI = dir2 & "\cp20c.ini"
+                SystemINI = dir2 & "\" & SERVERINI
             End If
             Try
                 ' A 32-bit process on 64-bit Windows is redirected from System32 to SysWOW64, and
@@ -63,7 +63,7 @@ Module Module2
                     IO.Directory.CreateDirectory(dir2)
                 End If
                 If IO.Directory.Exists(dir2) Then
-                    SysNativeINI = dir2 & "\cp20c.ini"
+                    SysNativeINI = dir2 & "\" & SERVERINI
                 End If
             Catch ex As Exception
             End Try
@@ -99,7 +99,7 @@ Module Module2
 		MsgsFile = UserDataPath & "\msgs." & Language & ".ini"
 		EngMsgsFile = UserDataPath & "\msgs.eng.ini"
 
-		LocalINI = UserDataPath & "\cp20c.ini"
+		LocalINI = UserDataPath & "\" & SERVERINI
 		PidFile = UserDataPath & "\cp20c.pid"
         DieFile = UserDataPath & "\cp20c.die"
 
